@@ -1,0 +1,185 @@
+Imports System
+Imports System.Data
+Imports System.Data.OleDb
+Imports System.Data.SqlClient
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Windows.Forms
+Imports CrystalDecisions.Shared
+''' <summary>
+''' Lists report categories and names from BOM50703 in a tree, and opens the selected report in the
+''' shared Form1 viewer.
+''' </summary>
+Public Class frmToolbox
+    Dim crConnectioninfo As New ConnectionInfo()
+    Dim myConnectionString As String
+    ''' <summary>
+    ''' Fills the tree in two passes: distinct categories become top-level nodes, then each category
+    ''' gets its report names as children.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim x1 As New HZCrystalViewer
+
+        myConnectionString = "Database=" & x1.GetDatabase() & ";Data Source=" & x1.GetDataSourceName
+        myConnectionString = myConnectionString & ";User ID=" & x1.GetUserID & "; Password=" & x1.GetPassword
+        myConnectionString = myConnectionString & ";Integrated Security=SSPI;Persist Security Info = no"
+        myConnectionString = myConnectionString & ";Connect Timeout=30"
+
+        Dim userconn As New SqlConnection(myConnectionString)
+        Dim sqlcmd As SqlCommand
+        Dim sqlStr As String
+        Dim dr As SqlDataReader
+        Dim tnCategory As TreeNode
+        Dim tnLocation As TreeNode
+
+        userconn.Open()
+        sqlStr = "Select DISTINCT Category from BOM50703"
+        sqlcmd = New SqlCommand(sqlStr, userconn)
+        dr = sqlcmd.ExecuteReader()
+
+        Do While dr.Read() = True
+            tnCategory = New TreeNode()
+            tnLocation = TreeView1.Nodes.Add(dr.GetValue(0).ToString)
+        Loop
+        ' The reader and connection are closed before the next query, because an open reader
+        ' blocks further commands on the same connection.
+        dr.Close()
+        userconn.Close()
+
+        For Each tnCategory In Me.TreeView1.Nodes
+            userconn.Open()
+            sqlStr = "Select RPRTNAME from BOM50703 where category = @category"
+            sqlcmd = New SqlCommand(sqlStr, userconn)
+            ' Node text is trimmed before matching. It is passed as a parameter, so quotes in it
+            ' do not change the query.
+            sqlcmd.Parameters.AddWithValue("@category", tnCategory.Text.Trim)
+            dr = sqlcmd.ExecuteReader()
+
+            Do While dr.Read() = True
+                tnCategory.Nodes.Add(dr.GetValue(0).ToString)
+            Loop
+            dr.Close()
+            userconn.Close()
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads the report's stored view settings from BOM50703, then shows the report in Form1's
+    ''' viewer.
+    ''' </summary>
+    Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
+        Dim ri As New ReportInformation
+        Dim viewmode As Integer
+        Dim myReportDocument As New ReportDocument
+
+        ' These assignments replace the name and path that ReportInformation read from the command
+        ' line.
+        ri.ReportName = "Work Order Summary"
+        ri.ReportLocation = "E:\devuser\Visual Studio Projects\HZCrystalViewer\Reports\Work_Order_Summary.rpt"
+
+        With crConnectioninfo
+            .ServerName = ri.DataSourceName
+            .UserID = ri.UserName
+            .Password = ri.Password
+            .DatabaseName = ri.Database
+        End With
+
+        Dim v As New Version
+
+        Me.Text = "Summit Report Viewer - v " & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major & "." & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Minor
+
+
+        myConnectionString = "Database=" & ri.Database & ";"
+        myConnectionString = myConnectionString & "Data Source=" & ri.DataSourceName & ";"
+        myConnectionString = myConnectionString & "User ID = " & ri.UserName & ";"
+        myConnectionString = myConnectionString & "Password=" & ri.Password & ";"
+        myConnectionString = myConnectionString & "Integrated Security=SSPI;Persist Security Info = no"
+
+        Dim UserConn As New SqlConnection(myConnectionString)
+        Dim SqlCmd As SqlCommand
+        Dim sqlStr As String
+        Dim dr As SqlDataReader
+
+        UserConn.Open()
+        ' Columns by index are 0 zoom, 1 orientation flag and 2 group-tree flag.
+        sqlStr = "SELECT cast(ViewMode as int),cast(viewtype as int),cast(showgroupby as int) FROM BOM50703 where RPRTNAME = @reportName"
+        SqlCmd = New SqlCommand(sqlStr, UserConn)
+        SqlCmd.Parameters.AddWithValue("@reportName", ri.ReportName)
+        dr = SqlCmd.ExecuteReader()
+        dr.Read()
+        ' The string converts to Boolean, so "0" hides the group tree and any other number shows
+        ' it.
+        Form1.CrystalReportViewer1.DisplayGroupTree = dr.GetValue(2).ToString
+
+        ' A nonzero viewtype gives landscape and zero gives portrait.
+        If dr.GetSqlInt32(1).ToString Then
+            myReportDocument.PrintOptions.PaperOrientation = PaperOrientation.Landscape
+        Else
+            myReportDocument.PrintOptions.PaperOrientation = PaperOrientation.Portrait
+        End If
+        viewmode = dr.GetSqlInt32(0).ToString
+        dr.Close()
+        UserConn.Close()
+
+        myReportDocument.Load(ri.ReportLocation)
+
+        Form1.CrystalReportViewer1.ReportSource = myReportDocument
+        Form1.CrystalReportViewer1.Visible = True
+
+        Form1.CrystalReportViewer1.Zoom(viewmode)
+    End Sub
+End Class
+
+''' <summary>
+''' Each field parses the command line again, and fewer than seven comma-separated values make
+''' construction throw.
+''' </summary>
+Public Class ReportInformation
+#Region " Attributes "
+    Public ReportLocation As String = GetCmdLineArgs(0)
+    Public DataSourceName As String = GetCmdLineArgs(1)
+    Public UserName As String = GetCmdLineArgs(2)
+    Public Password As String = GetCmdLineArgs(3)
+    Public Database As String = GetCmdLineArgs(4)
+    Public ReportOption As String = GetCmdLineArgs(5)
+    Public ReportName As String = GetCmdLineArgs(6)
+#End Region
+
+#Region " Public Methods "
+    ''' <summary>
+    ''' Returns the raw command line split on commas, so values are not trimmed and cannot contain
+    ''' commas.
+    ''' </summary>
+    Public Function GetCmdLineArgs() As String()
+        Dim delim As String = ","
+
+        '1st check
+        If (Microsoft.VisualBasic.Command() = "") Then
+            ' End stops the whole process, and so does a command line containing "=", ";", "'" or
+            ' "union".
+            MsgBox("No Parameters specified,  Exiting")
+            End
+        End If
+
+
+        '2nd check
+        If (Microsoft.VisualBasic.Command.IndexOf("=") <> -1) Or (Microsoft.VisualBasic.Command.IndexOf(";") <> -1) Or (Microsoft.VisualBasic.Command.IndexOf("union") <> -1) Or (Microsoft.VisualBasic.Command.IndexOf("'") <> -1) Then
+            MsgBox("You cannot embed strings into the parameters - Exiting")
+            End
+        End If
+
+        Try
+            Dim args As String = Microsoft.VisualBasic.Command()
+            ' For example, "a.rpt,srv,usr,pw,db,1,Sales" gives seven values, indexes 0 to 6.
+            Dim strArr() As String = args.Split(delim.ToCharArray()) 'Split Command Line Args using "," as delim
+
+            Return strArr
+        Catch ex As Exception
+            ' After these messages the function returns Nothing.
+            MsgBox("An error occurred: '{0}'")
+            MsgBox(ex.Message.ToString)
+        End Try
+    End Function
+#End Region
+
+End Class
