@@ -63,7 +63,7 @@ Partial Class HZCrystalViewer
         '
         Me.btnShowToolbar.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnShowToolbar.Image = CType(resources.GetObject("btnShowToolbar.Image"), System.Drawing.Image)
-        Me.btnShowToolbar.Location = New System.Drawing.Point(1000, 3)
+        Me.btnShowToolbar.Location = New System.Drawing.Point(784, 4)
         Me.btnShowToolbar.Name = "btnShowToolbar"
         Me.btnShowToolbar.Size = New System.Drawing.Size(48, 23)
         Me.btnShowToolbar.TabIndex = 5

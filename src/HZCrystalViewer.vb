@@ -38,7 +38,8 @@ Partial Public Class HZCrystalViewer
     <STAThread()>
     Public Shared Sub Main()
         ' My.Forms supplies the default instance, and its constructor runs InitializeComponent
-        ' before Load fires.
+        ' before Load fires. Form1 is that same running viewer, which the toolbox reads and fills.
+        Form1 = My.Forms.HZCrystalViewer
         Application.Run(My.Forms.HZCrystalViewer)
 
     End Sub
@@ -385,6 +386,7 @@ Partial Public Class HZCrystalViewer
             'and open report in viewer.
             CrystalReportViewer1.ReportSource = report
             CrystalReportViewer1.Visible = True
+            CrystalReportViewer1.Zoom(ReportZoom)
 
 
         Catch objException As Exception
@@ -467,7 +469,7 @@ Partial Public Class HZCrystalViewer
 
     ''' <summary>
     ''' This adds one range with both ends inclusive. An unknown parameter name throws inside the
-    ''' Try, so the message includes ParName, and the function returns Nothing.
+    ''' Try, so the message includes ParName, and the function returns the report unchanged.
     ''' </summary>
     Function AddParameterToReport(ByVal report As CrystalDecisions.CrystalReports.Engine.ReportDocument, ByVal ParName As String, ByVal FromValue As String, ByVal ToValue As String) As CrystalDecisions.CrystalReports.Engine.ReportDocument
         Dim myRange As CrystalDecisions.Shared.ParameterRangeValue = New CrystalDecisions.Shared.ParameterRangeValue
@@ -476,6 +478,7 @@ Partial Public Class HZCrystalViewer
         Dim myParamField As ParameterFieldDefinition
         Dim myCurrentValues As CrystalDecisions.Shared.ParameterValues = New CrystalDecisions.Shared.ParameterValues
 
+        AddParameterToReport = report
         myParamFields = report.DataDefinition.ParameterFields
         Try
             CodeLocation = "Setting range parameter start and end values"
@@ -492,7 +495,6 @@ Partial Public Class HZCrystalViewer
             myParamField.ApplyCurrentValues(myCurrentValues)
 
 
-            AddParameterToReport = report
         Catch objException As Exception
             MsgBox(objException.Message & " - " & ParName & " - " & CodeLocation)
         End Try

@@ -17,7 +17,7 @@ Public Class frmToolbox
     ''' gets its report names as children.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim x1 As New HZCrystalViewer
+        Dim x1 As HZCrystalViewer = Form1
 
         myConnectionString = "Database=" & x1.GetDatabase() & ";Data Source=" & x1.GetDataSourceName
         myConnectionString = myConnectionString & ";User ID=" & x1.GetUserID & "; Password=" & x1.GetPassword
@@ -68,20 +68,19 @@ Public Class frmToolbox
     ''' viewer.
     ''' </summary>
     Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
-        Dim ri As New ReportInformation
         Dim viewmode As Integer
         Dim myReportDocument As New ReportDocument
 
-        ' These assignments replace the name and path that ReportInformation read from the command
-        ' line.
-        ri.ReportName = "Work Order Summary"
-        ri.ReportLocation = "E:\devuser\Visual Studio Projects\HZCrystalViewer\Reports\Work_Order_Summary.rpt"
+        ' The picked report is in the folder of the report named on the command line, its spaces
+        ' written as underscores: "Work Order Summary" is Work_Order_Summary.rpt.
+        Dim ReportName As String = e.Node.Text
+        Dim ReportLocation As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Form1.GetReportLocation), ReportName.Replace(" ", "_") & ".rpt")
 
         With crConnectioninfo
-            .ServerName = ri.DataSourceName
-            .UserID = ri.UserName
-            .Password = ri.Password
-            .DatabaseName = ri.Database
+            .ServerName = Form1.GetDataSourceName
+            .UserID = Form1.GetUserID
+            .Password = Form1.GetPassword
+            .DatabaseName = Form1.GetDatabase
         End With
 
         Dim v As New Version
@@ -89,10 +88,10 @@ Public Class frmToolbox
         Me.Text = "Summit Report Viewer - v " & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major & "." & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Minor
 
 
-        myConnectionString = "Database=" & ri.Database & ";"
-        myConnectionString = myConnectionString & "Data Source=" & ri.DataSourceName & ";"
-        myConnectionString = myConnectionString & "User ID = " & ri.UserName & ";"
-        myConnectionString = myConnectionString & "Password=" & ri.Password & ";"
+        myConnectionString = "Database=" & Form1.GetDatabase & ";"
+        myConnectionString = myConnectionString & "Data Source=" & Form1.GetDataSourceName & ";"
+        myConnectionString = myConnectionString & "User ID = " & Form1.GetUserID & ";"
+        myConnectionString = myConnectionString & "Password=" & Form1.GetPassword & ";"
         myConnectionString = myConnectionString & "Integrated Security=SSPI;Persist Security Info = no"
 
         Dim UserConn As New SqlConnection(myConnectionString)
@@ -104,7 +103,7 @@ Public Class frmToolbox
         ' Columns by index are 0 zoom, 1 orientation flag and 2 group-tree flag.
         sqlStr = "SELECT cast(ViewMode as int),cast(viewtype as int),cast(showgroupby as int) FROM BOM50703 where RPRTNAME = @reportName"
         SqlCmd = New SqlCommand(sqlStr, UserConn)
-        SqlCmd.Parameters.AddWithValue("@reportName", ri.ReportName)
+        SqlCmd.Parameters.AddWithValue("@reportName", ReportName)
         dr = SqlCmd.ExecuteReader()
         dr.Read()
         ' The string converts to Boolean, so "0" hides the group tree and any other number shows
@@ -121,7 +120,7 @@ Public Class frmToolbox
         dr.Close()
         UserConn.Close()
 
-        myReportDocument.Load(ri.ReportLocation)
+        myReportDocument.Load(ReportLocation)
 
         Form1.CrystalReportViewer1.ReportSource = myReportDocument
         Form1.CrystalReportViewer1.Visible = True
