@@ -71,6 +71,8 @@ Public Class frmToolbox
         Dim viewmode As Integer
         Dim myReportDocument As New ReportDocument
 
+        ' A category node names no report (the tree selects its first node when it gets focus).
+        If e.Node.Parent Is Nothing Then Exit Sub
         ' The picked report is in the folder of the report named on the command line, its spaces
         ' written as underscores: "Work Order Summary" is Work_Order_Summary.rpt.
         Dim ReportName As String = e.Node.Text

@@ -218,11 +218,12 @@ Module ViewerTests
         Check(tree = "Sales:Sales Summary|Inventory:Inventory Listing", "The toolbox lists " & tree)
     End Sub
 
-    ' Toolbox job 2: picking a report shows it in the running viewer with its view settings.
+    ' Toolbox job 2: picking a report shows it in the running viewer with its view settings; a category opens none.
     Sub ToolboxOpensPickedReport()
         Dim text = ""
         RunViewer(Sub(viewer)
                       Using toolbox = OpenToolbox(viewer)
+                          toolbox.TreeView1.SelectedNode = toolbox.TreeView1.Nodes(1)
                           toolbox.TreeView1.SelectedNode = toolbox.TreeView1.Nodes(1).Nodes(0)
                           text = Shown(viewer)
                       End Using
