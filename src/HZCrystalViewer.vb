@@ -38,7 +38,8 @@ Partial Public Class HZCrystalViewer
     <STAThread()>
     Public Shared Sub Main()
         ' My.Forms supplies the default instance, and its constructor runs InitializeComponent
-        ' before Load fires. Form1 is that same running viewer, which the toolbox reads and fills.
+        ' before Load fires.
+        ' Form1 is that same running viewer, which the toolbox reads and fills.
         Form1 = My.Forms.HZCrystalViewer
         Application.Run(My.Forms.HZCrystalViewer)
 

@@ -20,12 +20,9 @@ Namespace CrystalDecisions.CrystalReports.Engine
             Dim tables = Database.Tables
             Dim section As New Section
             For Each line In lines
+                If line.Trim() = "" Then Continue For
                 Dim entry = line.Trim().Split(New Char() {" "c}, 2)
-                If entry.Length < 2 Then
-                    If line.Trim() = "" Then Continue For
-                    Throw New FormatException("Cannot read the line '" & line & "' of " & filename)
-                End If
-                Select Case entry(0)
+                Select Case If(entry.Length = 2, entry(0), "")
                     Case "Table"
                         tables.Add(New Table With {.Name = entry(1).Trim()})
                     Case "Parameter"
