@@ -156,6 +156,9 @@ Partial Public Class HZCrystalViewer
             ' number gives True. A NULL column gives empty text, which CBool rejects.
             CrystalReportViewer1.DisplayGroupTree = CBool(r.GetValue(2).ToString)
 
+            CodeLocation = "Loading the report"
+            'Load the report
+            report.Load(ReportLocation)
             CodeLocation = "Setting the Paper Orientation"
             ' A nonzero viewtype selects landscape, and zero selects portrait.
             If CBool(r.GetSqlInt32(1).ToString) = True Then
@@ -173,10 +176,6 @@ Partial Public Class HZCrystalViewer
             r.Close()
 
             conn2.Close()
-
-            CodeLocation = "Loading the report"
-            'Load the report
-            report.Load(ReportLocation)
 
             '*************************
             'Security Functions
@@ -346,6 +345,7 @@ Partial Public Class HZCrystalViewer
                         myParamField.ApplyCurrentValues(myCurrentValues)
 
                     End If
+                    ourConnection.Close()
                 End If
                 ' r1 is declared outside the loop and may still hold a reader from an earlier row,
                 ' so it is checked for Nothing first.
@@ -555,6 +555,7 @@ Partial Public Class HZCrystalViewer
 
                 End If
                 r1.Close()
+                ourConnection.Close()
 
             End While
             r.Close()
@@ -683,7 +684,7 @@ Partial Public Class HZCrystalViewer
             Return newParameters2
         Catch ex As Exception
 
-            MsgBox("An error occurred getting command line args: '{0}'")
+            MsgBox(String.Format("An error occurred getting command line args: '{0}'", ex.Message))
             MsgBox(ex.Message.ToString)
 
         End Try

@@ -21,7 +21,7 @@ Public Class frmToolbox
 
         myConnectionString = "Database=" & x1.GetDatabase() & ";Data Source=" & x1.GetDataSourceName
         myConnectionString = myConnectionString & ";User ID=" & x1.GetUserID & "; Password=" & x1.GetPassword
-        myConnectionString = myConnectionString & ";Integrated Security=SSPI;Persist Security Info = no"
+        myConnectionString = myConnectionString & ";Integrated Security=false;Persist Security Info = no"
         myConnectionString = myConnectionString & ";Connect Timeout=30"
 
         Dim userconn As New SqlConnection(myConnectionString)
@@ -31,6 +31,7 @@ Public Class frmToolbox
         Dim tnCategory As TreeNode
         Dim tnLocation As TreeNode
 
+        TreeView1.Nodes.Clear()
         userconn.Open()
         sqlStr = "Select DISTINCT Category from BOM50703"
         sqlcmd = New SqlCommand(sqlStr, userconn)
@@ -94,7 +95,7 @@ Public Class frmToolbox
         myConnectionString = myConnectionString & "Data Source=" & Form1.GetDataSourceName & ";"
         myConnectionString = myConnectionString & "User ID = " & Form1.GetUserID & ";"
         myConnectionString = myConnectionString & "Password=" & Form1.GetPassword & ";"
-        myConnectionString = myConnectionString & "Integrated Security=SSPI;Persist Security Info = no"
+        myConnectionString = myConnectionString & "Integrated Security=false;Persist Security Info = no"
 
         Dim UserConn As New SqlConnection(myConnectionString)
         Dim SqlCmd As SqlCommand
@@ -107,11 +108,16 @@ Public Class frmToolbox
         SqlCmd = New SqlCommand(sqlStr, UserConn)
         SqlCmd.Parameters.AddWithValue("@reportName", ReportName)
         dr = SqlCmd.ExecuteReader()
-        dr.Read()
+        If dr.Read() = False Then
+            UserConn.Close()
+            MsgBox("Check to see that '" & ReportName & "' exists in the BOM50703 table.")
+            Exit Sub
+        End If
         ' The string converts to Boolean, so "0" hides the group tree and any other number shows
         ' it.
         Form1.CrystalReportViewer1.DisplayGroupTree = dr.GetValue(2).ToString
 
+        myReportDocument.Load(ReportLocation)
         ' A nonzero viewtype gives landscape and zero gives portrait.
         If dr.GetSqlInt32(1).ToString Then
             myReportDocument.PrintOptions.PaperOrientation = PaperOrientation.Landscape
@@ -122,7 +128,8 @@ Public Class frmToolbox
         dr.Close()
         UserConn.Close()
 
-        myReportDocument.Load(ReportLocation)
+        ' The same logon and database as the viewer's report, on every table and subreport table.
+        myReportDocument = Form1.ReportSecurity(myReportDocument)
 
         Form1.CrystalReportViewer1.ReportSource = myReportDocument
         Form1.CrystalReportViewer1.Visible = True
@@ -177,7 +184,7 @@ Public Class ReportInformation
             Return strArr
         Catch ex As Exception
             ' After these messages the function returns Nothing.
-            MsgBox("An error occurred: '{0}'")
+            MsgBox(String.Format("An error occurred: '{0}'", ex.Message))
             MsgBox(ex.Message.ToString)
         End Try
     End Function

@@ -218,17 +218,28 @@ Module ViewerTests
         Check(tree = "Sales:Sales Summary|Inventory:Inventory Listing", "The toolbox lists " & tree)
     End Sub
 
-    ' Toolbox job 2: picking a report shows it in the running viewer with its view settings; a category opens none.
+    ' Toolbox job 2: picking a report shows it in the running viewer with its view settings and the viewer's
+    ' logon; a category opens none; a report whose BOM50703 row is gone gives a message and leaves the viewer.
     Sub ToolboxOpensPickedReport()
-        Dim text = ""
+        Dim text = "", kept = False
         RunViewer(Sub(viewer)
                       Using toolbox = OpenToolbox(viewer)
+                          Dim first = Shown(viewer)
+                          Execute("UPDATE BOM50703 SET RPRTNAME = 'Gone' WHERE RPRTNAME = 'Inventory Listing'")
+                          Try
+                              toolbox.TreeView1.SelectedNode = toolbox.TreeView1.Nodes(1).Nodes(0)
+                          Finally
+                              Execute("UPDATE BOM50703 SET RPRTNAME = 'Inventory Listing' WHERE RPRTNAME = 'Gone'")
+                          End Try
+                          kept = Shown(viewer) = first
                           toolbox.TreeView1.SelectedNode = toolbox.TreeView1.Nodes(1)
                           toolbox.TreeView1.SelectedNode = toolbox.TreeView1.Nodes(1).Nodes(0)
                           text = Shown(viewer)
                       End Using
                   End Sub)
-        Dim expected = {"Report file: " & IO.Path.Combine(ReportFolder, "Inventory_Listing.rpt"), "Paper orientation: Portrait", "Zoom: 75", "Group tree: hidden"}
-        Check(Lines(text).Take(4).SequenceEqual(expected), "The viewer shows:" & vbLf & text & vbLf & String.Join(" / ", Messages))
+        Dim expected = {"Report file: " & IO.Path.Combine(ReportFolder, "Inventory_Listing.rpt"), "Paper orientation: Portrait", "Zoom: 75", "Group tree: hidden",
+            "Table Items: ReportDb.dbo.Items (server " & Args(1) & ", database ReportDb, user " & Args(2) & ")"}
+        Check(Lines(text).Take(5).SequenceEqual(expected), "The viewer shows:" & vbLf & text & vbLf & String.Join(" / ", Messages))
+        Check(kept AndAlso Messages.SequenceEqual({"Check to see that 'Inventory Listing' exists in the BOM50703 table."}), "Messages: " & String.Join(" / ", Messages))
     End Sub
 End Module

@@ -13,10 +13,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         ''' <summary>
         ''' Table lines after a Subreport line belong to that subreport. A missing file, or a line
-        ''' that is none of the three, throws.
+        ''' that is none of the three, throws. The file's own print options replace any set before.
         ''' </summary>
         Public Sub Load(ByVal filename As String)
             Dim lines = System.IO.File.ReadAllLines(filename)
+            _PrintOptions = New PrintOptions
             Dim tables = Database.Tables
             Dim section As New Section
             For Each line In lines

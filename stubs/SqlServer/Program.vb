@@ -105,8 +105,7 @@ Module Program
             m(i) = ((b << 4) Or (b >> 4)) And 255
         Next
         Dim name = Text(40), db = Text(68)
-        ' A login with SSPI data (integrated security) stands in for Windows sign-in: accept it.
-        If BitConverter.ToUInt16(m, 80) = 0 AndAlso (name <> LoginUser OrElse Text(44) <> LoginPassword) Then
+        If name <> LoginUser OrElse Text(44) <> LoginPassword Then
             Fail(w, 18456, 14, $"Login failed for user '{name}'.") : Done(w, 2, 0) : Return False
         End If
         If db <> "" AndAlso Not db.Equals(ServedDb, StringComparison.OrdinalIgnoreCase) Then
