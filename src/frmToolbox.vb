@@ -17,10 +17,8 @@ Public Class frmToolbox
     ''' gets its report names as children.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim x1 As HZCrystalViewer = Form1
-
-        myConnectionString = "Database=" & x1.GetDatabase() & ";Data Source=" & x1.GetDataSourceName
-        myConnectionString = myConnectionString & ";User ID=" & x1.GetUserID & "; Password=" & x1.GetPassword
+        myConnectionString = "Database=" & Form1.GetDatabase() & ";Data Source=" & Form1.GetDataSourceName
+        myConnectionString = myConnectionString & ";User ID=" & Form1.GetUserID & "; Password=" & Form1.GetPassword
         myConnectionString = myConnectionString & ";Integrated Security=false;Persist Security Info = no"
         myConnectionString = myConnectionString & ";Connect Timeout=30"
 
@@ -29,7 +27,6 @@ Public Class frmToolbox
         Dim sqlStr As String
         Dim dr As SqlDataReader
         Dim tnCategory As TreeNode
-        Dim tnLocation As TreeNode
 
         TreeView1.Nodes.Clear()
         userconn.Open()
@@ -38,8 +35,7 @@ Public Class frmToolbox
         dr = sqlcmd.ExecuteReader()
 
         Do While dr.Read() = True
-            tnCategory = New TreeNode()
-            tnLocation = TreeView1.Nodes.Add(dr.GetValue(0).ToString)
+            TreeView1.Nodes.Add(dr.GetValue(0).ToString)
         Loop
         ' The reader and connection are closed before the next query, because an open reader
         ' blocks further commands on the same connection.
@@ -85,8 +81,6 @@ Public Class frmToolbox
             .Password = Form1.GetPassword
             .DatabaseName = Form1.GetDatabase
         End With
-
-        Dim v As New Version
 
         Me.Text = "Summit Report Viewer - v " & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major & "." & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Minor
 
