@@ -32,7 +32,6 @@ Partial Public Class HZCrystalViewer
     Protected StatusPanelUser As New System.Windows.Forms.StatusBarPanel
     Protected StatusPanelReport As New System.Windows.Forms.StatusBarPanel
     Protected StatusPanelReportName As New System.Windows.Forms.StatusBarPanel
-    Protected StatusPanelCompName As New System.Windows.Forms.StatusBarPanel
     Protected StatusPanelDate As New System.Windows.Forms.StatusBarPanel
 
     <STAThread()>
@@ -762,12 +761,11 @@ Partial Public Class HZCrystalViewer
         StatusPanelReportName.AutoSize = StatusBarPanelAutoSize.Spring
         mainStatusBar.Panels.Add(StatusPanelReportName)
 
-        StatusPanelCompName.BorderStyle = StatusBarPanelBorderStyle.Raised
-        ' This panel shows the load time, not the company, on a 12-hour clock with no AM or PM
-        ' marker.
-        StatusPanelCompName.Text = DateTime.Now.ToString("MMM-dd-yyyy hh:mm")
-        StatusPanelCompName.AutoSize = StatusBarPanelAutoSize.Spring
-        mainStatusBar.Panels.Add(StatusPanelCompName)
+        StatusPanelDate.BorderStyle = StatusBarPanelBorderStyle.Raised
+        ' This panel shows the load time on a 12-hour clock with no AM or PM marker.
+        StatusPanelDate.Text = DateTime.Now.ToString("MMM-dd-yyyy hh:mm")
+        StatusPanelDate.AutoSize = StatusBarPanelAutoSize.Spring
+        mainStatusBar.Panels.Add(StatusPanelDate)
 
         'status bar should be below the Crystal Report Viewer, not covering it.
         mainStatusBar.ShowPanels = True
