@@ -168,7 +168,7 @@ Partial Public Class HZCrystalViewer
             CodeLocation = "Setting the Zoom"
             Dim ReportZoom As Integer
             ReportZoom = r.GetSqlInt32(0).ToString
-            If ReportZoom = False Then
+            If ReportZoom = 0 Then
                 ReportZoom = 100
             End If
 
@@ -652,8 +652,8 @@ Partial Public Class HZCrystalViewer
 
 
             CodeLocation = "Before [ check"
-            'Check to be sure that we HAVE space seperators
-            If (Microsoft.VisualBasic.Command().IndexOf("[")) = -1 Then
+            'Check to be sure that we HAVE [ seperators
+            If (Microsoft.VisualBasic.Command().IndexOf(cmdSeperator)) = -1 Then
                 'If NOT, give error message
                 CodeLocation = "In [ check"
                 MsgBox("Incorrect command line seperator")
@@ -674,17 +674,15 @@ Partial Public Class HZCrystalViewer
                 End
             End If
 
-            Dim newParameters = Microsoft.VisualBasic.Command()
             ' The values come back in a fixed order: 0 report path, 1 server, 2 user, 3 company, 4
             ' password, 5 database, 6 report option, 7 report name. For example,
             ' "C:\r.rpt[SRV[usr[Co[x[DB1[3[RPT" splits into 8 parts. Values are not trimmed, so
             ' spaces next to "[" become part of them. Parts after the eighth are ignored.
-            Dim newParameters2 As String() = newParameters.Split(cmdSeperator.ToCharArray())
-            Return newParameters2
+            Return Microsoft.VisualBasic.Command().Split(cmdSeperator.ToCharArray())
         Catch ex As Exception
 
             MsgBox(String.Format("An error occurred getting command line args: '{0}'", ex.Message))
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
 
         End Try
 

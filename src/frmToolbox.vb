@@ -179,7 +179,7 @@ Public Class ReportInformation
         Catch ex As Exception
             ' After these messages the function returns Nothing.
             MsgBox(String.Format("An error occurred: '{0}'", ex.Message))
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Function
 #End Region
