@@ -698,33 +698,32 @@ Partial Public Class HZCrystalViewer
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         'Build Information button.  This lets the Go Admin know the command line parameters of the passed records.  
 
-        Dim frm2 = New frmInfo()
-        frm2.txtUserName.Text = UserID
-        frm2.txtDSN.Text = DataSourceName
-        frm2.txtReportOption.Text = ReportOption
-        frm2.txtUserName.Text = UserID
-        frm2.txtDatabase.Text = Database
-        frm2.txtReportName.Text = ReportName
-        frm2.txtReportLocation.Text = ReportLocation
-        frm2.txtCompanyName.Text = CompName
+        Dim infoForm = New frmInfo()
+        infoForm.txtUserName.Text = UserID
+        infoForm.txtDSN.Text = DataSourceName
+        infoForm.txtReportOption.Text = ReportOption
+        infoForm.txtDatabase.Text = Database
+        infoForm.txtReportName.Text = ReportName
+        infoForm.txtReportLocation.Text = ReportLocation
+        infoForm.txtCompanyName.Text = CompName
 
         '------------------------------------
         Dim oVersionInfo As System.Diagnostics.FileVersionInfo
         oVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(Application.ExecutablePath)
-        frm2.txtRptViewVersion.Text = "Version " & oVersionInfo.FileMajorPart.ToString & "." & oVersionInfo.FileMinorPart.ToString & "." & oVersionInfo.FileBuildPart.ToString
+        infoForm.txtRptViewVersion.Text = "Version " & oVersionInfo.FileMajorPart.ToString & "." & oVersionInfo.FileMinorPart.ToString & "." & oVersionInfo.FileBuildPart.ToString
         '-------------------------------------
 
-        frm2.ShowDialog(Me)
+        infoForm.ShowDialog(Me)
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
-        frm2.Dispose()
+        infoForm.Dispose()
     End Sub
 
     Private Sub btnShowToolbar_Click(sender As System.Object, e As System.EventArgs) Handles btnShowToolbar.Click
         ' This form is modeless and is not disposed here. It stays open independently of this
         ' form.
-        Dim frm3 = New frmToolbox()
+        Dim toolbox = New frmToolbox()
 
-        frm3.Show()
+        toolbox.Show()
     End Sub
 
     Private Sub CrystalReportViewer1_Load(sender As System.Object, e As System.EventArgs) Handles CrystalReportViewer1.Load
