@@ -10,7 +10,6 @@ Imports CrystalDecisions.Shared
 ''' shared Form1 viewer.
 ''' </summary>
 Public Class frmToolbox
-    Dim crConnectioninfo As New ConnectionInfo()
     Dim myConnectionString As String
     ''' <summary>
     ''' Fills the tree in two passes: distinct categories become top-level nodes, then each category
@@ -74,13 +73,6 @@ Public Class frmToolbox
         ' written as underscores: "Work Order Summary" is Work_Order_Summary.rpt.
         Dim ReportName As String = e.Node.Text
         Dim ReportLocation As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Form1.GetReportLocation), ReportName.Replace(" ", "_") & ".rpt")
-
-        With crConnectioninfo
-            .ServerName = Form1.GetDataSourceName
-            .UserID = Form1.GetUserID
-            .Password = Form1.GetPassword
-            .DatabaseName = Form1.GetDatabase
-        End With
 
         Me.Text = "Summit Report Viewer - v " & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major & "." & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Minor
 
